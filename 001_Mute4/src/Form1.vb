@@ -280,9 +280,9 @@ Public Class Form1
 #Region "Timer And Notification Definitions and Maintenance"
     Private ReadOnly Property ApplicationPath() As String
         Get
-            ' On the Compact Framework, CodeBase is a file path, so this gives the program's
-            ' folder.
-            Return System.IO.Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase)
+            ' CodeBase is a file: URI on the full framework and Mono, and its LocalPath a plain file
+            ' path, so this gives the program's folder.
+            Return System.IO.Path.GetDirectoryName(New Uri([Assembly].GetExecutingAssembly().GetName().CodeBase).LocalPath)
         End Get
     End Property
 

@@ -42,4 +42,20 @@ Public Class WP7Button
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
     End Sub
 
+    ''' <summary>
+    ''' Fills with BackColor and draws a border and the Text centred in Font, in ForeColor, or in
+    ''' InactiveForeColor when disabled.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        Dim textColor As Color = If(Me.Enabled, Me.ForeColor, _grayText)
+        Using back As New SolidBrush(Me.BackColor), fore As New SolidBrush(textColor), border As New Pen(textColor), format As New StringFormat()
+            e.Graphics.FillRectangle(back, Me.ClientRectangle)
+            e.Graphics.DrawRectangle(border, 0, 0, Me.Width - 1, Me.Height - 1)
+            format.Alignment = StringAlignment.Center
+            format.LineAlignment = StringAlignment.Center
+            e.Graphics.DrawString(Me.Text, Me.Font, fore, New RectangleF(0, 0, Me.Width, Me.Height), format)
+        End Using
+        MyBase.OnPaint(e)
+    End Sub
+
 End Class
