@@ -64,8 +64,10 @@ Public Class Notify
 
         If due.Count > 0 Then
             WriteQueue(queue)
+            ' The device's paths use backslashes; Mono needs the program's own folder to find its
+            ' native libraries.
             For Each application As String In due
-                Process.Start(application)
+                Process.Start(application.Replace("\"c, Path.DirectorySeparatorChar))
             Next
         End If
         Return queue
