@@ -135,7 +135,6 @@ Public Class Mute4Tests
         AssertAbout(DateTime.Now.AddMinutes(45), Assert.Single(Queue()).StartTime)
         Assert.Equal("0 Vibrate", Sound)
         Assert.Equal("1", Saved("Settings", "Advanced"))
-        Notify.ClearUserNotification(Notify.GetUserNotificationHandles()(0))
         Dim again As Form1 = Start()
         Assert.True(again.PanelAdvanced.Enabled)
         Assert.False(again.PanelBasic.Enabled)
@@ -154,7 +153,6 @@ Public Class Mute4Tests
 
         Assert.Equal(tomorrow.Add(New TimeSpan(10, 20, 30)), Assert.Single(Queue()).StartTime)
         Assert.Equal("1", Saved("Settings", "SetAt"))
-        Notify.ClearUserNotification(Notify.GetUserNotificationHandles()(0))
         Dim again As Form1 = Start()
         Assert.True(again.PanelSetAt.Enabled)
         Assert.False(again.PanelSetTo.Enabled)
