@@ -20,8 +20,8 @@ Public Class IniTests
 
     <Fact>
     Public Sub LoadsFromFileStringAndStream()
-        Dim data As String = Lines("; comment", "[Main]", " Width = 320 ", "empty=", "a=b=c",
-                                   "[Other]", "x=1", "[OTHER]", "y=2")
+        Dim data As String = Lines("orphan=1", "; comment", "[Main]", " Width = 320 ", "empty=", "a=b=c",
+                                   "[Other]", "x=1", "[OTHER]", "y=2", "[b]", "z=1")
         System.IO.File.WriteAllText(_file, data)
         Dim fromString As New NorveTec.Ini.File
         fromString.LoadData(data)
@@ -31,16 +31,17 @@ Public Class IniTests
         End Using
 
         For Each ini As NorveTec.Ini.File In {New NorveTec.Ini.File(_file), fromString, fromStream}
-            Assert.Equal(2, ini.Sections.Count)
+            Assert.Equal(3, ini.Sections.Count)
             Assert.Equal({"Width", "empty", "a"}, ini("MAIN").Keys)
             Assert.Equal("320", ini("main")("width"))
             Assert.Equal("", ini("Main")("empty"))
             Assert.Equal("b=c", ini("Main")("a"))
             Assert.Equal({"y"}, ini("Other").Keys)
+            Assert.Equal("1", ini("b")("z"))
         Next
 
         fromString.LoadFile(Path.Combine(_dir, "missing.ini"))
-        Assert.Equal(2, fromString.Sections.Count)
+        Assert.Equal(3, fromString.Sections.Count)
     End Sub
 
     <Fact>
@@ -127,7 +128,7 @@ Public Class IniTests
 
     <Fact>
     Public Sub SaveKeepingCommentsMergesIntoTheFile()
-        System.IO.File.WriteAllText(_file, Lines("; top", "[MAIN]", "Width = 320", "Old=1", "", "[Other]", "x=1"))
+        System.IO.File.WriteAllText(_file, Lines("; top", "[MAIN]", "Width = 320", "Old=1", "", "[Other]", "x=1", "", "[c]", "w=1"))
         Dim ini As New NorveTec.Ini.File
         ini.AddSection("Main")
         ini("Main")("Width") = "640"
@@ -137,10 +138,12 @@ Public Class IniTests
         ini("Other")("y") = "2"
         ini.AddSection("New")
         ini("New")("z") = "3"
+        ini.AddSection("c")
+        ini("c")("w") = "2"
 
         ini.Save(_file, True)
 
-        Assert.Equal(Lines("; top", "[MAIN]", "Width = 640", "Depth = 24", "", "[Other]", "x = 1", "y = 2", "", "[New]", "z = 3"),
+        Assert.Equal(Lines("; top", "[MAIN]", "Width = 640", "Depth = 24", "", "[Other]", "x = 1", "y = 2", "", "[c]", "w = 2", "", "[New]", "z = 3"),
                      System.IO.File.ReadAllText(_file))
         Assert.Equal({_file}, Directory.GetFiles(_dir))
     End Sub

@@ -68,9 +68,9 @@ Public Class File
                 ElseIf s.Chars(0) = "["c Then
                     ' A section header - find the end of it and take the stuff in between as the section ID
                     Dim rb As Integer = s.IndexOf("]"c)
-                    ' Needs at least two characters before ']': "[ab]" gives rb = 3, while "[a]"
-                    ' and "[]" are ignored and the keys after them go to the previous section.
-                    If rb > 2 Then
+                    ' Needs at least one character before ']': "[a]" gives rb = 2, while "[]" is
+                    ' ignored and the keys after it go to the previous section.
+                    If rb > 1 Then
                         ' Indicate a new section object
                         currentSection = New Section
                         ' Everything between the brackets, trimmed; text after ']' is ignored. For
@@ -88,9 +88,10 @@ Public Class File
                         ' Add the new section
                         _sections.Add(currentSection.Name, currentSection)
                     End If
-                Else
+                ElseIf currentSection IsNot Nothing Then
                     ' Look for the first equals; use this as the "key" for the
-                    ' value to look up, trimming whitespace on either side
+                    ' value to look up, trimming whitespace on either side. Lines before the
+                    ' first section header belong to no section and are skipped.
                     Dim ep As Integer = s.IndexOf("=")
                     ' A line that starts with '=' or has no '=' is skipped. Only the first '='
                     ' splits, so "a=b=c" gives key "a" and value "b=c".
@@ -122,9 +123,9 @@ Public Class File
         If System.IO.File.Exists(filename) Then
             ' Only reached when the file exists; a missing file leaves the held data unchanged and
             ' raises no error.
-            Dim f As New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
-            LoadData(f)
-            f.Close()
+            Using f As New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
+                LoadData(f)
+            End Using
         End If
     End Sub
 
@@ -141,7 +142,13 @@ Public Class File
             ' every held section as new. FileShare.None keeps other processes out until both files
             ' are closed.
             Dim incomingFile As New FileStream(filename, FileMode.OpenOrCreate, FileAccess.Read, FileShare.None)
-            Dim outgoingFile As New FileStream(tempFilename, FileMode.Create, FileAccess.Write, FileShare.None)
+            Dim outgoingFile As FileStream
+            Try
+                outgoingFile = New FileStream(tempFilename, FileMode.Create, FileAccess.Write, FileShare.None)
+            Catch
+                incomingFile.Close()
+                Throw
+            End Try
 
             Dim tr As New StreamReader(incomingFile, True)
             ' The output is always UTF-8, whatever encoding the original used.
@@ -211,9 +218,9 @@ Public Class File
                         ' Find the end, capture everything between brackets
                         Dim rb As Integer = s.IndexOf("]"c)
 
-                        ' Same rule as loading: a header needs at least two characters before ']'.
-                        ' A shorter header is neither copied nor changes the current section.
-                        If rb > 2 Then
+                        ' Same rule as loading: a header needs at least one character before ']'.
+                        ' "[]" is neither copied nor changes the current section.
+                        If rb > 1 Then
                             ' Save the name of the new section, this is so that we can stuff 
                             ' any keys that haven't been saved back to this point in the
                             ' file. This could be savedname, or == "" to output stuff
@@ -350,10 +357,12 @@ Public Class File
                 System.IO.File.Move(tempFilename, filename)
 
             Catch
-                ' On any failure the temporary file is removed and the exception is rethrown
-                ' unchanged.
+                ' On any failure the temporary file is closed and removed, unless the original
+                ' is already deleted and the temporary file holds the only copy; the exception
+                ' is rethrown unchanged.
                 Try
-                    If System.IO.File.Exists(tempFilename) Then
+                    outgoingFile.Close()
+                    If System.IO.File.Exists(tempFilename) AndAlso System.IO.File.Exists(filename) Then
                         System.IO.File.Delete(tempFilename)
                     End If
                 Catch

@@ -144,7 +144,7 @@ Public Class Section
                     ' Setting Nothing on an existing key removes it.
                     Me.Remove(key)
                 End If
-            Else
+            ElseIf value IsNot Nothing Then
                 Me.Add(key, value)
             End If
         End Set
