@@ -510,12 +510,17 @@ Public Class Form1
         Dim s As New Settings
         ' push our current ini data into it
         s.SetIni(_curIni)
+        ' the modes on screen, which ReloadIni would replace with the saved ones
+        Dim advanced As Boolean = _advanced
+        Dim setat As Boolean = _setat
         ' show it modally
         If s.ShowDialog() = Windows.Forms.DialogResult.OK Then
             SaveIni()
             ' ReloadIni rebuilds the preset list from the edited settings. It may reset the
             ' current timeout and save again.
             ReloadIni()
+            _advanced = advanced
+            _setat = setat
         End If
     End Sub
 
