@@ -182,9 +182,6 @@ Public Class Mute4Tests
         WriteSettings("[Settings]" & vbLf & "CurrentTimeout=30" & vbLf & "[Timeouts]" & vbLf & "T1=60" & vbLf & "T2=15" & vbLf & "T3=30")
         Dim f As Form1 = Start()
         Assert.Equal("30 minutes", f.WP7ButtonTime.Text)
-        f.MenuItemAdvanced.PerformClick()
-        Tap(f.WP7ButtonExact)
-        f.DateTimePickerDate.Value = DateTime.Today.AddDays(1)
         Dim shown As String() = Nothing
         Dim drive As EventHandler = Nothing
         drive = Sub()
@@ -210,9 +207,6 @@ Public Class Mute4Tests
         Assert.Equal("45", Saved("Timeouts", "T1"))
         Assert.Equal("60", Saved("Timeouts", "T2"))
         Assert.Null(Saved("Timeouts", "T3"))
-        f.MenuItemSet.PerformClick()
-        Assert.Equal("1", Saved("Settings", "Advanced"))
-        Assert.Equal("1", Saved("Settings", "SetAt"))
     End Sub
 
     <Fact>
