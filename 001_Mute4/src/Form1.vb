@@ -51,10 +51,9 @@ Public Class Form1
 
         ' set the state based upon past trends
         If _advanced Then MenuItemAdvanced_Click(Me, System.EventArgs.Empty)
-        ' The handler ignores its arguments, so these only satisfy the signature; 2 ^ 20 is
-        ' MouseButtons.Left. This runs even in basic mode, which leaves PanelSetAt enabled behind
-        ' PanelBasic.
-        If _setat Then WP7ButtonExact_Click(Me, New System.Windows.Forms.MouseEventArgs(2 ^ 20, 1, 0, 0, 0))
+        ' The handler ignores its arguments, so these only satisfy the signature. This runs even
+        ' in basic mode, which leaves PanelSetAt enabled behind PanelBasic.
+        If _setat Then WP7ButtonExact_Click(Me, New System.Windows.Forms.MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
 
         ' see if there is an existing timer on the device
         Dim t As DateTime = ExistingMute4Timer
